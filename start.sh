@@ -27,7 +27,7 @@ dotnet build src/App.vbproj -v q -nologo
 
 # The host's working folder is .run/: files the pages write by a relative path land there.
 mkdir -p .run
-[ -f .run/nginx.pid ] && nginx -p "$root/" -c nginx.conf -s stop 2>/dev/null || true
+pkill -f "master process nginx -p .* -c nginx.conf" || true
 pkill -f fastcgi-mono-server4 || true
 sleep 1
 (cd .run && exec setsid fastcgi-mono-server4 /applications=/:"$root/src" /socket=tcp:127.0.0.1:9000) \

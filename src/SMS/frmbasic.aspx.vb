@@ -206,7 +206,7 @@ Partial Class SMS_frmbasic
             ' Selected items are removed one at a time until none is left selected, so a
             ' multi-selection is fully removed.
             While lstContactList.SelectedItem IsNot Nothing
-                lstContactList.Items.Remove(lstContactList.SelectedItem)
+                lstContactList.Items.RemoveAt(lstContactList.SelectedIndex)
             End While
             countContactList()
         Catch ex As Exception
@@ -288,7 +288,7 @@ Partial Class SMS_frmbasic
                             If dtDupicateContactNo = "" Then
                                 dtDupicateContactNo = lstContactList.Items(intI2).Text
                             Else
-                                If dtDupicateContactNo.Contains(lstContactList.Items(intI2).Text) = False Then
+                                If ("," & dtDupicateContactNo & ",").Contains("," & lstContactList.Items(intI2).Text & ",") = False Then
                                     dtDupicateContactNo = dtDupicateContactNo & "," & lstContactList.Items(intI2).Text
                                 End If
                             End If

@@ -239,7 +239,7 @@ Partial Class SMS_frmbasic
         End Try
     End Function
     Protected Sub btnSend_Click(sender As Object, e As EventArgs)
-        Dim dtDupicateContactNo As String = ""
+        Dim strDuplicateContactNo As String = ""
         Try
 
             ClearMsg()
@@ -255,14 +255,14 @@ Partial Class SMS_frmbasic
 
             ' Numbers typed in are checked when added, but popup numbers are not, so duplicates
             ' are checked again before anything is stored.
-            dtDupicateContactNo = chkIfFound()
-            If dtDupicateContactNo = "" Then
+            strDuplicateContactNo = chkIfFound()
+            If strDuplicateContactNo = "" Then
                 Insert(vbIsUniCode, strMsg)
                 lblSuccessMsg.Text = "Message has been successfully saved and queuing to send."
                 lblCharLength.Text = "0 characters."
 
             Else
-                Throw New Exception("Duplicate Contact No Found.Please remove: " & dtDupicateContactNo & "")
+                Throw New Exception("Duplicate Contact No Found.Please remove: " & strDuplicateContactNo & "")
             End If
 
             countContactList()
@@ -279,24 +279,24 @@ Partial Class SMS_frmbasic
 
         Dim intI1 As Integer = 0
         Dim intI2 As Integer = 0
-        Dim dtDupicateContactNo As String = ""
+        Dim strDuplicateContactNo As String = ""
         Try
             For intI2 = 0 To lstContactList.Items.Count - 1
                 For intI1 = 0 To lstContactList.Items.Count - 1
                     If intI1 <> intI2 Then
                         If lstContactList.Items(intI2).Text = lstContactList.Items(intI1).Text Then
-                            If dtDupicateContactNo = "" Then
-                                dtDupicateContactNo = lstContactList.Items(intI2).Text
+                            If strDuplicateContactNo = "" Then
+                                strDuplicateContactNo = lstContactList.Items(intI2).Text
                             Else
-                                If ("," & dtDupicateContactNo & ",").Contains("," & lstContactList.Items(intI2).Text & ",") = False Then
-                                    dtDupicateContactNo = dtDupicateContactNo & "," & lstContactList.Items(intI2).Text
+                                If ("," & strDuplicateContactNo & ",").Contains("," & lstContactList.Items(intI2).Text & ",") = False Then
+                                    strDuplicateContactNo = strDuplicateContactNo & "," & lstContactList.Items(intI2).Text
                                 End If
                             End If
                         End If
                     End If
                 Next
             Next
-            Return dtDupicateContactNo
+            Return strDuplicateContactNo
         Catch ex As Exception
             Throw ex
         End Try
@@ -474,33 +474,33 @@ Partial Class SMS_frmbasic
     ''' </summary>
     Private Sub getFrPopUp()
         Dim ds As New DataSet
-        Dim strMsg As String
+        Dim strBasketFile As String
 
         Try
             Dim intI1 As Integer
             Dim intI2 As Integer
             Dim strContactNo As String
             Dim strContactNoSplit() As String
-            Dim strDelimiZero2() As String = New String(0) {"/"}
+            Dim strDelimiter() As String = {"/"}
 
             ' The character count is recomputed on the server after each postback from the text
             ' actually posted.
             lblCharLength.Text = txtMsg.Text.Length & " characters."
-            strMsg = "C:\WINDOWS\Temp\" & Session("ID") & "-MyBasket.xml"
-            If File.Exists(strMsg) Then
-                ds.ReadXml(strMsg)
+            strBasketFile = "C:\WINDOWS\Temp\" & Session("ID") & "-MyBasket.xml"
+            If File.Exists(strBasketFile) Then
+                ds.ReadXml(strBasketFile)
                 For intI1 = 0 To ds.Tables(0).Rows.Count - 1
 
                     strContactNo = getContactNoByREcipientNo(ds.Tables(0).Rows(intI1).Item("RecipientId"), ds.Tables(0).Rows(intI1).Item("GroupId"))
                     ' One stored contact number can hold several numbers separated by "/". For
                     ' example, "60121111111/60122222222" adds two list items, and empty pieces are
                     ' dropped. Nothing here checks for duplicates, so btnSend_Click checks again.
-                    strContactNoSplit = strContactNo.Split(strDelimiZero2, StringSplitOptions.RemoveEmptyEntries)
+                    strContactNoSplit = strContactNo.Split(strDelimiter, StringSplitOptions.RemoveEmptyEntries)
                     For intI2 = 0 To strContactNoSplit.Length - 1
                         lstContactList.Items.Add(strContactNoSplit(intI2))
                     Next
                 Next
-                File.Delete(strMsg)
+                File.Delete(strBasketFile)
             End If
 
         Catch ex As Exception

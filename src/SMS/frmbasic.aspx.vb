@@ -262,7 +262,7 @@ Partial Class SMS_frmbasic
                 lblCharLength.Text = "0 characters."
 
             Else
-                Throw New Exception("Duplicate Contact No Found.Please remove: " & strDuplicateContactNo & "")
+                Throw New Exception("Duplicate Contact No Found.Please remove: " & strDuplicateContactNo)
             End If
 
             countContactList()
@@ -407,10 +407,8 @@ Partial Class SMS_frmbasic
         End Try
     End Function
     Private Function getComleteMsg(vstrMsg As String) As String
-        Dim strMsg As String = ""
         Try
-            strMsg = lblMsgHeader.Text & vstrMsg
-            Return strMsg
+            Return lblMsgHeader.Text & vstrMsg
         Catch ex As Exception
             Throw ex
         End Try
@@ -420,8 +418,7 @@ Partial Class SMS_frmbasic
     Private Function getSenderId() As Integer
         Try
 
-            Dim strSndID As Integer = CInt(ddlSender.SelectedItem.Value)
-            Return strSndID
+            Return CInt(ddlSender.SelectedItem.Value)
         Catch ex As Exception
             Throw ex
         End Try
@@ -555,7 +552,7 @@ Partial Class SMS_frmbasic
         End Try
     End Function
     Private Sub countContactList()
-        lblCountList.Text = "Total Contact: " & lstContactList.Items.Count.ToString.Trim
+        lblCountList.Text = "Total Contact: " & lstContactList.Items.Count.ToString
     End Sub
 
 
